@@ -315,6 +315,17 @@ Public Class Camera
 #Region "Thread"
 
     ''' <summary>
+    ''' Waits for any earlier capture, then grabs nbFrame frames into buffer on captureThread and
+    ''' returns at once; cb runs on that thread when the grab is over.
+    ''' </summary>
+    Public Sub GrabFrame(ByVal nbFrame As Integer, ByRef buffer() As Byte, ByVal cb As CaptureCallback)
+        cleanThreads()
+        takevideoObject = New threadTakeVideo(Me, nbFrame, buffer, cb)
+        captureThread = New Thread(AddressOf takevideoObject.ThreadRun)
+        captureThread.Start()
+    End Sub
+
+    ''' <summary>
     ''' Blocks until the capture thread finishes. Clearing the capture object afterwards also
     ''' discards its error, so IsErrorCapture then returns False.
     ''' </summary>

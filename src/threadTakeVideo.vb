@@ -2,6 +2,11 @@ Imports Lumenera.USB
 Imports Lumenera.USB.dll
 
 ''' <summary>
+''' Called on the capture thread when the grab of the frames is over.
+''' </summary>
+Public Delegate Sub CaptureCallback()
+
+''' <summary>
 ''' Class to made threading with TakeVideo function of lucamera library
 ''' </summary>
 Public Class threadTakeVideo
