@@ -216,7 +216,7 @@ Public Class Camera
             ' The larger axis is reported, for example X=2 and Y=1 gives 2. SetFormat writes one
             ' value to both axes.
             sampling = Math.Max(f.SubSampleX, f.SubSampleY)
-            If (f.FlagsX Or f.FlagsY) = -1 Then
+            If ((f.FlagsX Or f.FlagsY) And LucamFrameFormatFlag.SUB_SAMPLES_AVERAGED) <> 0 Then
                 binning = True
             Else
                 binning = False
