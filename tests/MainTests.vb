@@ -1,6 +1,5 @@
 Imports System.Threading
 Imports System.Windows.Forms
-Imports Lumenera.USB
 Imports TakeVideoEx
 Imports Xunit
 
