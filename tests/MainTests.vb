@@ -28,7 +28,7 @@ Public Class MainTests
         Return form
     End Function
 
-    Private Shared Function Running(ByVal nbFrame As String) As Main
+    Private Shared Function Running() As Main
         Dim form As Main = Connected()
         form.TextBoxX.Text = "0"
         form.TextBoxY.Text = "0"
@@ -36,7 +36,7 @@ Public Class MainTests
         form.TextBoxHeigth.Text = "240"
         form.TextBoxSampling.Text = "1"
         form.TextBoxFrameRate.Text = "25"
-        form.TextBoxNBFrame.Text = nbFrame
+        form.TextBoxNBFrame.Text = "10"
         form.ButtonRun.PerformClick()
         Return form
     End Function
@@ -65,7 +65,7 @@ Public Class MainTests
 
     <Fact>
     Public Sub RunStreamsAndCountsFrames()
-        Dim form As Main = Running("10")
+        Dim form As Main = Running()
         Try
             Assert.Equal("Stop", form.ButtonRun.Text)
             Assert.True(form.ButtonCapture.Visible)
@@ -77,7 +77,7 @@ Public Class MainTests
 
     <Fact>
     Public Sub StopEndsTheStream()
-        Dim form As Main = Running("10")
+        Dim form As Main = Running()
         Try
             Pump(Function() CInt(form.LabelFrameCounter.Text) > 0, 10)
             form.ButtonRun.PerformClick()
@@ -94,7 +94,7 @@ Public Class MainTests
 
     <Fact>
     Public Sub CaptureGrabsTheFramesAndEnablesTheButtonAgain()
-        Dim form As Main = Running("10")
+        Dim form As Main = Running()
         Try
             form.ButtonCapture.PerformClick()
             Assert.False(form.ButtonCapture.Enabled)
