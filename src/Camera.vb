@@ -152,6 +152,7 @@ Public Class Camera
     Public Sub Disconnect()
         Try
             api.CameraClose(hCam)
+            cameraHandle = IntPtr.Zero
         Catch ex As LucamException
             Throw ex
         End Try

@@ -18,6 +18,7 @@ Public Class CameraTests
     Public Sub DisconnectClosesTheHandle()
         Dim cam As Camera = Connected()
         cam.Disconnect()
+        Assert.False(cam.IsConnected())
         Assert.Throws(Of LucamException)(Function() cam.GetFrameRate())
     End Sub
 
