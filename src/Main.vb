@@ -64,8 +64,8 @@ Public Class Main
                 Me.ButtonCapture.Visible = False
             End If
         Catch ex As Exception
-            ' camera is Nothing when Connect was never clicked.
-            If camera IsNot Nothing Then
+            ' camera is Nothing when Connect was never clicked, and not connected when it failed.
+            If camera IsNot Nothing AndAlso camera.IsConnected() Then
                 camera.StopStreaming(Me.PanelPreview.Handle)
             End If
             ButtonRun.Text = "Run"
