@@ -13,6 +13,9 @@ Public Class Main
 
     Private Sub ButtonConnect_Click(sender As Object, e As EventArgs) Handles ButtonConnect.Click
         Try
+            ' A second Connect first stops and closes the camera that was open before.
+            If ButtonRun.Text.CompareTo("Stop") = 0 Then ButtonRun_Click(sender, e)
+            If camera IsNot Nothing AndAlso camera.IsConnected() Then camera.Disconnect()
             ' Any text that is not a number throws and ends up in the MsgBox below.
             camera = New Camera(Convert.ToInt32(TextBoxIndex.Text))
             camera.Connect()
