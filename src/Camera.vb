@@ -323,6 +323,8 @@ Public Class Camera
         cleanThreads()
         takevideoObject = New threadTakeVideo(Me, nbFrame, buffer, cb)
         captureThread = New Thread(AddressOf takevideoObject.ThreadRun)
+        ' A grab into memory does not keep the program running once its window is closed.
+        captureThread.IsBackground = True
         captureThread.Start()
     End Sub
 
