@@ -102,7 +102,7 @@ Public Class Camera
     '*                 Dispose()'ed and false if object is being finalized   *'
     '*                                                                       *'
     '*************************************************************************'
-    Protected disposed As [Boolean] = False
+    Protected disposed As Boolean = False
 
     '*************************************************************************'
     '* Dispose(bool):  Thsi method actually disposes and cleans up an object.* '
@@ -112,7 +112,7 @@ Public Class Camera
     '*                                                                       *'
     '*    CleanThreads should be called BEFORE Join()'ing on any threads     *'
     '*************************************************************************'
-    Protected Overridable Overloads Sub Dispose(ByVal disposing As [Boolean])
+    Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
         ' A second call does nothing, and the capture thread is joined only once.
         If Not Me.disposed Then
 
