@@ -121,7 +121,7 @@ Public Class Main
     Private Sub ButtonCapture_Click(sender As Object, e As EventArgs) Handles ButtonCapture.Click
         Try
             Dim nbFrame As Integer = 0
-            Dim side As UInt64 = 0
+            Dim bufferSize As UInt64 = 0
             nbFrame = Convert.ToInt32(TextBoxNBFrame.Text)
 
             Dim o_corner_x, o_corner_y, o_width, o_height, o_sampling As Integer
@@ -129,16 +129,16 @@ Public Class Main
             Dim o_bit16 As Boolean
             camera.GetFormat(o_corner_x, o_corner_y, o_width, o_height, o_sampling, o_binning, o_bit16)
             ' The / operator divides as Double here, so the frame size is rounded when stored in
-            ' side. For example, 1280 x 960 at sampling 2 with bit 16 and 500 frames gives 640 *
-            ' 480 * 2 * 500 = 307200000 bytes.
-            side = (o_width / o_sampling) * (o_height / o_sampling)
+            ' bufferSize. For example, 1280 x 960 at sampling 2 with bit 16 and 500 frames gives
+            ' 640 * 480 * 2 * 500 = 307200000 bytes.
+            bufferSize = (o_width / o_sampling) * (o_height / o_sampling)
             If o_bit16 Then
-                side = side * 2
+                bufferSize = bufferSize * 2
             End If
-            side = side * nbFrame
-            ' A VB array bound is the last index, so this buffer holds side + 1 bytes.
-            Dim dataBuffer As Byte() = New Byte(side) {}
-            If dataBuffer.Length < side Then
+            bufferSize = bufferSize * nbFrame
+            ' A VB array bound is the last index, so this buffer holds bufferSize + 1 bytes.
+            Dim dataBuffer As Byte() = New Byte(bufferSize) {}
+            If dataBuffer.Length < bufferSize Then
                 Throw New Exception("memory allocation error")
             End If
             camera.GrabFrame(Convert.ToInt32(TextBoxNBFrame.Text), dataBuffer, AddressOf MycaptureCallback)
